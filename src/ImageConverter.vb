@@ -1,5 +1,3 @@
-Imports System.IO
-
 ''' <summary>
 ''' Image helpers for the icons: MainForm's calls reach this module before
 ''' System.Drawing.ImageConverter.
