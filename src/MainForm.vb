@@ -193,7 +193,7 @@ Public Class MainForm
             ElseIf File.Exists(eData) Then
                 TextBoxIcon.Text = eData
                 IconData = File.ReadAllBytes(eData)
-                LedBulbIcon.Image = Image.FromFile(eData)
+                LedBulbIcon.Image = ImageConverter.byteArrayToImage(IconData, Imaging.ImageFormat.Png)
             End If
 
         Catch
@@ -235,7 +235,7 @@ Public Class MainForm
 
         ' Every dropped file is processed in turn, so the last matching file decides the final
         ' values. Exit For leaves only the extension loop.
-        For Each File As String In e.Data.GetData(DataFormats.FileDrop)
+        For Each File As String In If(e.Data.GetData(DataFormats.FileDrop), New String() {})
             If System.IO.File.Exists(File) Then
                 For Each title_Extension As String In SupportedTitles
                     If File.ToLower.EndsWith(title_Extension) Then
@@ -250,7 +250,7 @@ Public Class MainForm
 
     Private Sub TextBoxTitleId_DragDrop(ByVal sender As Object, ByVal e As DragEventArgs) Handles TextBoxTitleId.DragDrop
 
-        For Each File As String In e.Data.GetData(DataFormats.FileDrop)
+        For Each File As String In If(e.Data.GetData(DataFormats.FileDrop), New String() {})
             If System.IO.File.Exists(File) Then
                 For Each title_Extension As String In SupportedTitles
                     If File.ToLower.EndsWith(title_Extension) Then
@@ -265,7 +265,7 @@ Public Class MainForm
 
     Private Sub TextBoxIcon_DragDrop(ByVal sender As Object, ByVal e As DragEventArgs) Handles TextBoxIcon.DragDrop
 
-        For Each File As String In e.Data.GetData(DataFormats.FileDrop)
+        For Each File As String In If(e.Data.GetData(DataFormats.FileDrop), New String() {})
 
             If System.IO.File.Exists(File) Then
 
@@ -295,14 +295,14 @@ Public Class MainForm
     Private IconData As Byte() = Nothing
 
     ''' <summary>
-    ''' Returns IconData unchanged when the image already has the target size, so the original bytes
-    ''' are kept rather than re-encoded. Otherwise the resized image is saved as PNG. Any failure
-    ''' returns Nothing.
+    ''' Returns IconData unchanged when the image is a PNG that already has the target size, so the
+    ''' original bytes are kept rather than re-encoded. Otherwise the resized image is saved as PNG.
+    ''' Any failure returns Nothing.
     ''' </summary>
     Public Function ResizeImageStream(ByVal original As Image, ByVal imagesize As Size) As Byte()
 
         Try
-            If original.Width = imagesize.Width And original.Height = imagesize.Height Then
+            If original.Width = imagesize.Width And original.Height = imagesize.Height And original.RawFormat.Equals(Imaging.ImageFormat.Png) Then
                 Return IconData
             Else
                 Dim outputmapstream As MemoryStream
@@ -487,12 +487,17 @@ Public Class MainForm
         _sfo = _sfo.Replace("585858583030303030", _replacetitleid_hexstring)
 
         ' Replace Title (max. 128 bytes)
-        Dim _replacetitle_bytes1 As Byte() = System.Text.Encoding.UTF8.GetBytes(InputTitle)
+        ' A title over 128 bytes is cut to the whole characters that fit, so that the
+        ' replacement is never longer than the placeholder.
+        Dim _title As String = InputTitle
+        While System.Text.Encoding.UTF8.GetByteCount(_title) > 128
+            _title = _title.Remove(_title.Length - 1)
+        End While
+        Dim _replacetitle_bytes1 As Byte() = System.Text.Encoding.UTF8.GetBytes(_title)
         Dim _replacetitle_hexstring As String = BytesHexConverter.BytesToHexString(_replacetitle_bytes1)
 
         ' Pads with zeros to 256 hex digits, which is 128 bytes. For example, a 5-byte title gives
-        ' 10 digits and gets 246 zeros added. A title over 128 bytes is left unpadded and makes
-        ' the output longer.
+        ' 10 digits and gets 246 zeros added.
         While _replacetitle_hexstring.Length < 256
             _replacetitle_hexstring += "0"
         End While

@@ -51,8 +51,8 @@ Public Class Pbp
         PbpVersion = byteArrayToLittleEndianInteger(buf)
         ' Counts only the bytes from Pos to the end of the stream.
         PbpSize = PbpStrm.Length() - Pos
-        ' The offset table follows the signature and version, at byte 8.
-        Dim currOffset As Integer = 8
+        ' The offset table follows the signature and version, at Pos + 8.
+        Dim currOffset As Long = Pos + 8
         For i As Integer = 0 To 7
             PbpStream.Seek(currOffset, SeekOrigin.Begin)
             PbpStream.Read(buf, 0, buf.Length)

@@ -82,7 +82,11 @@ Public Class JobTests
     ''' Raises DragEnter and DragDrop on the box as a drop from the desktop does.
     ''' </summary>
     Private Shared Sub Drop(ByVal box As TextBox, ByVal filePath As String)
-        Dim e As New DragEventArgs(New DataObject(DataFormats.FileDrop, New String() {filePath}), 0, 0, 0, DragDropEffects.Copy, DragDropEffects.None)
+        Drop(box, New DataObject(DataFormats.FileDrop, New String() {filePath}))
+    End Sub
+
+    Private Shared Sub Drop(ByVal box As TextBox, ByVal data As DataObject)
+        Dim e As New DragEventArgs(data, 0, 0, 0, DragDropEffects.Copy, DragDropEffects.None)
         For Each handler As String In {"OnDragEnter", "OnDragDrop"}
             GetType(Control).GetMethod(handler, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(box, {e})
         Next
@@ -102,6 +106,12 @@ Public Class JobTests
         Drop(Form.TextBoxTitle, otherPath)
         Drop(Form.TextBoxTitleId, otherPath)
         Drop(Form.TextBoxIcon, otherImage)
+        AssertFields("Dropped", "DROP00002", imagePath, Color.Blue)
+
+        ' Plain text is let in by DragEnter, but only files are taken.
+        For Each box As TextBox In {Form.TextBoxTitle, Form.TextBoxTitleId, Form.TextBoxIcon}
+            Drop(box, New DataObject(DataFormats.StringFormat, "plain text"))
+        Next
         AssertFields("Dropped", "DROP00002", imagePath, Color.Blue)
     End Sub
 
@@ -168,6 +178,16 @@ Public Class JobTests
         Dim second As String = Path.Combine(Folder, "SECOND.PBP")
         Form.CreatePBOOT(second)
         ReadBack(second, "Second", "ABCD12345", New Size(80, 80))
+
+        ' A title over 128 UTF-8 bytes is cut to the characters that fit, and the values after
+        ' it stay where the SFO's offsets point.
+        Form.TextBoxTitle.Text = New String("é"c, 100)
+        Dim third As String = Path.Combine(Folder, "THIRD.PBP")
+        Form.CreatePBOOT(third)
+        Dim paramSfo As New Global.BubbleCreator.Sfo
+        paramSfo.Loadsfo(New MemoryStream(Form.ReadFileFromPBP(third, Global.BubbleCreator.Pbp.DataType.ParamSfo)))
+        Assert.Equal("6.60", paramSfo.GetParam("PSP_SYSTEM_VER").data)
+        Assert.Equal("0", paramSfo.GetParam("USE_USB").data)
     End Sub
 
     <Fact>

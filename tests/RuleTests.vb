@@ -57,6 +57,16 @@ Public Class RuleTests
             Assert.Equal(0L, archive.FileSize(Global.BubbleCreator.Pbp.DataType.Pic0Png))
             Assert.Equal(0L, archive.FileSize(Global.BubbleCreator.Pbp.DataType.PsarData))
         End Using
+
+        ' An archive that starts at Pos inside a larger stream has its table read from there.
+        Dim placed As New MemoryStream()
+        placed.Write(New Byte(15) {}, 0, 16)
+        placed.Write(Pbp(paramSfo, icon), 0, 40 + paramSfo.Length + icon.Length)
+        Using archive As New Global.BubbleCreator.Pbp
+            archive.LoadPbp(placed, 16)
+            Assert.Equal(40 + paramSfo.Length, archive.FileOffset(Global.BubbleCreator.Pbp.DataType.Icon0Png))
+            Assert.Equal(CLng(icon.Length), archive.FileSize(Global.BubbleCreator.Pbp.DataType.Icon0Png))
+        End Using
     End Sub
 
     <Fact>
@@ -69,5 +79,12 @@ Public Class RuleTests
         Dim pboot As String = Path.Combine(Folder, "EXACT.PBP")
         Form.CreatePBOOT(pboot)
         Assert.Equal(original, Form.ReadFileFromPBP(pboot, Global.BubbleCreator.Pbp.DataType.Icon0Png))
+
+        ' Other formats at the target size are still written as PNG.
+        Form.ProcessFile(Save("exact.jpg", Png(144, 80, Color.Red, Imaging.ImageFormat.Jpeg)), 2)
+        Form.CreatePBOOT(pboot)
+        Using icon As Image = Image.FromStream(New MemoryStream(Form.ReadFileFromPBP(pboot, Global.BubbleCreator.Pbp.DataType.Icon0Png)))
+            Assert.Equal(Imaging.ImageFormat.Png, icon.RawFormat)
+        End Using
     End Sub
 End Class

@@ -32,10 +32,10 @@ Module TestFiles
         Return filePath
     End Function
 
-    Public Function Png(ByVal width As Integer, ByVal height As Integer, ByVal fill As Color) As Byte()
+    Public Function Png(ByVal width As Integer, ByVal height As Integer, ByVal fill As Color, Optional ByVal format As Imaging.ImageFormat = Nothing) As Byte()
         Using image As New Bitmap(width, height), g As Graphics = Graphics.FromImage(image), stream As New MemoryStream()
             g.Clear(fill)
-            image.Save(stream, Imaging.ImageFormat.Png)
+            image.Save(stream, If(format, Imaging.ImageFormat.Png))
             Return stream.ToArray()
         End Using
     End Function
