@@ -49,8 +49,9 @@ Public Class RuleTests
 
         Dim paramSfo As Byte() = Sfo("Sized", "SIZE00001")
         Dim icon As Byte() = Png(144, 80, Color.Red)
+        Dim archiveBytes As Byte() = Pbp(paramSfo, icon)
         Using archive As New Global.BubbleCreator.Pbp
-            archive.LoadPbp(New MemoryStream(Pbp(paramSfo, icon)), 0)
+            archive.LoadPbp(New MemoryStream(archiveBytes), 0)
             Assert.Equal(CLng(paramSfo.Length), archive.FileSize(Global.BubbleCreator.Pbp.DataType.ParamSfo))
             Assert.Equal(40 + paramSfo.Length, archive.FileOffset(Global.BubbleCreator.Pbp.DataType.Icon0Png))
             Assert.Equal(CLng(icon.Length), archive.FileSize(Global.BubbleCreator.Pbp.DataType.Icon0Png))
@@ -61,7 +62,7 @@ Public Class RuleTests
         ' An archive that starts at Pos inside a larger stream has its table read from there.
         Dim placed As New MemoryStream()
         placed.Write(New Byte(15) {}, 0, 16)
-        placed.Write(Pbp(paramSfo, icon), 0, 40 + paramSfo.Length + icon.Length)
+        placed.Write(archiveBytes, 0, archiveBytes.Length)
         Using archive As New Global.BubbleCreator.Pbp
             archive.LoadPbp(placed, 16)
             Assert.Equal(40 + paramSfo.Length, archive.FileOffset(Global.BubbleCreator.Pbp.DataType.Icon0Png))
