@@ -14,10 +14,10 @@ Public Class MainForm
 #Region "MainForm"
     Private Sub MainForm_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
 
-        Dim strEmbeddedAssembly As String = My.Application.Info.AssemblyName & ".IsoReader.dll"
-        EmbeddedAssembly.Load(strEmbeddedAssembly, "System.Windows.Forms.IsoReader.dll")
+        Dim strEmbeddedAssembly As String = My.Application.Info.AssemblyName & ".DiscUtils.Iso9660.dll"
+        EmbeddedAssembly.Load(strEmbeddedAssembly, "System.Windows.Forms.DiscUtils.Iso9660.dll")
 
-        ' The handler has to be registered before any method using IsoReader types first runs,
+        ' The handler has to be registered before any method using DiscUtils types first runs,
         ' because the runtime looks for that assembly only then.
         AddHandler AppDomain.CurrentDomain.AssemblyResolve, AddressOf CurrentDomain_AssemblyResolve
 
@@ -340,7 +340,7 @@ Public Class MainForm
         Using iso As New FileStream(InputFile, _
                      FileMode.Open, FileAccess.Read, FileShare.Read)
 
-            Using cd As New IsoReader.Iso9660.CDReader(iso, True)
+            Using cd As New DiscUtils.Iso9660.CDReader(iso, True)
 
                 If cd.Exists(filepath) Then
 

@@ -26,7 +26,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub StartWritesReadmeAndRegistersIsoReader()
+    Public Sub StartWritesReadmeAndRegistersDiscUtils()
         Assert.Equal(Global.BubbleCreator.My.Resources.readme, File.ReadAllText(Readme))
         Dim isoReader = GetType(MainForm).Assembly.GetReferencedAssemblies().Single(Function(a) a.Name = "DiscUtils.Iso9660")
         Assert.NotNull(EmbeddedAssembly.Get(isoReader.FullName))
