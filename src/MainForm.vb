@@ -113,7 +113,7 @@ Public Class MainForm
     ''' file is loaded as an image whatever the index. Errors are swallowed, so fields set before a
     ''' failure keep their new values.
     ''' </summary>
-    Public Sub ProcessFile(ByVal eData As String, ByVal index As Integer)
+    Public Sub ProcessFile(ByVal inputFile As String, ByVal index As Integer)
 
         Dim rData As Byte() = Nothing
 
@@ -121,9 +121,9 @@ Public Class MainForm
 
             ' fileType is read only after IsSupportedFile has run, because AndAlso evaluates left
             ' to right.
-            If File.Exists(eData) AndAlso SupportedFiles.IsSupportedFile(eData) AndAlso _
+            If File.Exists(inputFile) AndAlso SupportedFiles.IsSupportedFile(inputFile) AndAlso _
                     SupportedFiles.fileType = SupportedFiles.FileTypes.PSPGAME Then
-                rData = ReadFileFromISO(eData, "PSP_GAME\PARAM.SFO")
+                rData = ReadFileFromISO(inputFile, "PSP_GAME\PARAM.SFO")
 
                 If rData IsNot Nothing Then
                     Dim paramSfo As New Sfo
@@ -140,19 +140,19 @@ Public Class MainForm
                 End If
 
                 If index = 0 Or index = 2 Then
-                    rData = ReadFileFromISO(eData, "PSP_GAME\ICON0.PNG")
+                    rData = ReadFileFromISO(inputFile, "PSP_GAME\ICON0.PNG")
 
                     If rData IsNot Nothing Then
                         IconData = rData
                         LedBulbIcon.Image = ImageConverter.byteArrayToImage(rData, Imaging.ImageFormat.Png)
-                        TextBoxIcon.Text = eData
+                        TextBoxIcon.Text = inputFile
                     End If
                 End If
 
-            ElseIf File.Exists(eData) AndAlso SupportedFiles.IsSupportedFile(eData) AndAlso _
+            ElseIf File.Exists(inputFile) AndAlso SupportedFiles.IsSupportedFile(inputFile) AndAlso _
                     SupportedFiles.fileType = SupportedFiles.FileTypes.PBP Then
 
-                rData = ReadFileFromPBP(eData, Pbp.DataType.ParamSfo)
+                rData = ReadFileFromPBP(inputFile, Pbp.DataType.ParamSfo)
 
                 If rData IsNot Nothing Then
                     Dim paramSfo As New Sfo
@@ -167,20 +167,20 @@ Public Class MainForm
                 End If
 
                 If index = 0 Or index = 2 Then
-                    rData = ReadFileFromPBP(eData, Pbp.DataType.Icon0Png)
+                    rData = ReadFileFromPBP(inputFile, Pbp.DataType.Icon0Png)
 
                     If rData IsNot Nothing Then
                         IconData = rData
                         LedBulbIcon.Image = ImageConverter.byteArrayToImage(rData, Imaging.ImageFormat.Png)
-                        TextBoxIcon.Text = eData
+                        TextBoxIcon.Text = inputFile
                     End If
                 End If
 
-            ElseIf File.Exists(eData) AndAlso SupportedFiles.IsSupportedFile(eData) AndAlso _
+            ElseIf File.Exists(inputFile) AndAlso SupportedFiles.IsSupportedFile(inputFile) AndAlso _
                     SupportedFiles.fileType = SupportedFiles.FileTypes.SFO Then
 
                 Dim paramSfo As New Sfo
-                paramSfo.Loadsfo(eData)
+                paramSfo.Loadsfo(inputFile)
                 If index = 0 Then
                     TextBoxTitle.Text = paramSfo.GetParam("TITLE").data.Replace("_", " ")
                     LedBulbIcon.TextString = paramSfo.GetParam("TITLE").data.Replace("_", " ")
@@ -190,17 +190,15 @@ Public Class MainForm
                 End If
 
 
-            ElseIf File.Exists(eData) Then
-                TextBoxIcon.Text = eData
-                IconData = File.ReadAllBytes(eData)
+            ElseIf File.Exists(inputFile) Then
+                TextBoxIcon.Text = inputFile
+                IconData = File.ReadAllBytes(inputFile)
                 LedBulbIcon.Image = ImageConverter.byteArrayToImage(IconData, Imaging.ImageFormat.Png)
             End If
 
         Catch
-            rData = Nothing
         End Try
 
-        rData = Nothing
     End Sub
 	
 	 Private Sub TextBoxTitleId_TextChanged(ByVal sender As Object, ByVal e As EventArgs) Handles TextBoxTitleId.TextChanged
@@ -305,11 +303,10 @@ Public Class MainForm
             If original.Width = imagesize.Width And original.Height = imagesize.Height And original.RawFormat.Equals(Imaging.ImageFormat.Png) Then
                 Return IconData
             Else
-                Dim outputmapstream As MemoryStream
                 Dim newimage As Image = ResizeImage(original, imagesize, False)
-                outputmapstream = New MemoryStream()
-                newimage.Save(outputmapstream, Imaging.ImageFormat.Png)
-                Return outputmapstream.ToArray
+                Dim outputstream As New MemoryStream()
+                newimage.Save(outputstream, Imaging.ImageFormat.Png)
+                Return outputstream.ToArray
             End If
         Catch
         End Try
@@ -397,13 +394,13 @@ Public Class MainForm
 #Region "Check Input"
     ''' <summary>
     ''' In Visual Basic, Nothing = "" is True, so an input that was never set also fails.
-    ''' minimium_length counts characters, not bytes.
+    ''' minimum_length counts characters, not bytes.
     ''' </summary>
-    Public Function ValidString(ByVal str As String, Optional ByVal minimium_length As Integer = 0) As Boolean
+    Public Function ValidString(ByVal str As String, Optional ByVal minimum_length As Integer = 0) As Boolean
         If str = "" Then
             Return False
         End If
-        If str.Length < minimium_length Then Return False
+        If str.Length < minimum_length Then Return False
         Return True
     End Function
 #End Region
@@ -478,8 +475,8 @@ Public Class MainForm
         Dim _sfo As String = BytesHexConverter.BytesToHexString(SfoTemplate)
         ' ASCII turns any character outside its range into "?", one byte each, so the byte count
         ' still equals the character count.
-        Dim _replacetitle_bytes As Byte() = System.Text.Encoding.ASCII.GetBytes(InputTitleId)
-        Dim _replacetitleid_hexstring As String = BytesHexConverter.BytesToHexString(_replacetitle_bytes)
+        Dim _replacetitleid_bytes As Byte() = System.Text.Encoding.ASCII.GetBytes(InputTitleId)
+        Dim _replacetitleid_hexstring As String = BytesHexConverter.BytesToHexString(_replacetitleid_bytes)
         ' The ID is matched as a hex text run, so its replacement must be exactly as long as the
         ' placeholder to keep every later offset in the SFO in place. ButtonCreate demands at
         ' least 9 characters and the text box stops typing at 9, but MaxLength does not limit text
@@ -493,8 +490,8 @@ Public Class MainForm
         While System.Text.Encoding.UTF8.GetByteCount(_title) > 128
             _title = _title.Remove(_title.Length - 1)
         End While
-        Dim _replacetitle_bytes1 As Byte() = System.Text.Encoding.UTF8.GetBytes(_title)
-        Dim _replacetitle_hexstring As String = BytesHexConverter.BytesToHexString(_replacetitle_bytes1)
+        Dim _replacetitle_bytes As Byte() = System.Text.Encoding.UTF8.GetBytes(_title)
+        Dim _replacetitle_hexstring As String = BytesHexConverter.BytesToHexString(_replacetitle_bytes)
 
         ' Pads with zeros to 256 hex digits, which is 128 bytes. For example, a 5-byte title gives
         ' 10 digits and gets 246 zeros added.
@@ -503,10 +500,9 @@ Public Class MainForm
         End While
 
         _sfo = _sfo.Replace("427562626C650000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000000", _replacetitle_hexstring)
-        Dim _array() As Byte = BytesHexConverter.HexStringToBytes(_sfo)
         ' SfoData gets a new array instead of being changed in place, which is what keeps
         ' SfoTemplate holding the original bytes.
-        SfoData = _array
+        SfoData = BytesHexConverter.HexStringToBytes(_sfo)
     End Sub
 
     ''' <summary>
@@ -523,16 +519,16 @@ Public Class MainForm
             ' Must run before SfoData is written, since it swaps in the filled-in copy.
             PrepareSFO()
 
-            Dim ContainerFile As Byte() = Nothing
+            Dim ResizedIcon As Byte() = Nothing
 
             ' The icon is re-encoded to 80 by 80 for the mini style and 144 by 80 otherwise. If no
-            ' icon was loaded or resizing fails, ContainerFile stays Nothing and no icon is
+            ' icon was loaded or resizing fails, ResizedIcon stays Nothing and no icon is
             ' written.
             If Not IconData Is Nothing Then
                 If CheckBoxMiniIcon.Checked Then
-                    ContainerFile = ResizeImageStream(ImageConverter.byteArrayToImage(IconData, Imaging.ImageFormat.Png), New Size(80, 80))
+                    ResizedIcon = ResizeImageStream(ImageConverter.byteArrayToImage(IconData, Imaging.ImageFormat.Png), New Size(80, 80))
                 Else
-                    ContainerFile = ResizeImageStream(ImageConverter.byteArrayToImage(IconData, Imaging.ImageFormat.Png), New Size(144, 80))
+                    ResizedIcon = ResizeImageStream(ImageConverter.byteArrayToImage(IconData, Imaging.ImageFormat.Png), New Size(144, 80))
                 End If
             End If
 
@@ -542,11 +538,11 @@ Public Class MainForm
                 outstream.Write(PbpData, 0, PbpData.Length)
                 outstream.Write(SfoData, 0, SfoData.Length)
 
-                If Not ContainerFile Is Nothing Then
+                If Not ResizedIcon Is Nothing Then
                     ' Stays 0 when there is no icon, which the header patch below uses to tell the
                     ' two cases apart.
                     _fileoffsets(0) = CInt(outstream.Position)
-                    outstream.Write(ContainerFile, 0, ContainerFile.Length)
+                    outstream.Write(ResizedIcon, 0, ResizedIcon.Length)
                 End If
                 _fileoffsets(1) = CInt(outstream.Position)
                 outstream.Write(pspData, 0, pspData.Length)
@@ -569,20 +565,20 @@ Public Class MainForm
 
 
                 outstream.Position = 20
-                Dim _panumber_byte() As Byte = System.BitConverter.GetBytes(_fileoffsets(1))
-                outstream.Write(_panumber_byte, 0, _panumber_byte.Length)
+                Dim _pic0number_byte() As Byte = System.BitConverter.GetBytes(_fileoffsets(1))
+                outstream.Write(_pic0number_byte, 0, _pic0number_byte.Length)
 
                 outstream.Position = 24
-                Dim _unknown01_byte() As Byte = System.BitConverter.GetBytes(_fileoffsets(1))
-                outstream.Write(_unknown01_byte, 0, _unknown01_byte.Length)
+                Dim _pic1number_byte() As Byte = System.BitConverter.GetBytes(_fileoffsets(1))
+                outstream.Write(_pic1number_byte, 0, _pic1number_byte.Length)
 
                 outstream.Position = 28
-                Dim _unknown02_byte() As Byte = System.BitConverter.GetBytes(_fileoffsets(1))
-                outstream.Write(_unknown02_byte, 0, _unknown02_byte.Length)
+                Dim _snd0number_byte() As Byte = System.BitConverter.GetBytes(_fileoffsets(1))
+                outstream.Write(_snd0number_byte, 0, _snd0number_byte.Length)
 
                 outstream.Position = 32
-                Dim _unknown03_byte() As Byte = System.BitConverter.GetBytes(_fileoffsets(1))
-                outstream.Write(_unknown03_byte, 0, _unknown03_byte.Length)
+                Dim _pspnumber_byte() As Byte = System.BitConverter.GetBytes(_fileoffsets(1))
+                outstream.Write(_pspnumber_byte, 0, _pspnumber_byte.Length)
 
                 outstream.Position = 36
                 Dim _psarnumber_byte() As Byte = System.BitConverter.GetBytes(_fileoffsets(2))
