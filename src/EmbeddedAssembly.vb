@@ -15,13 +15,12 @@ Public Class EmbeddedAssembly
         End If
         Dim assem As Assembly
         Dim ba As Byte() = Nothing
-        assem = Nothing
         Dim curAsm = Assembly.GetExecutingAssembly()
         Using stm As Stream = curAsm.GetManifestResourceStream(embeddedResource)
             If (stm Is Nothing) Then
                 Throw New Exception(embeddedResource + " is not found in Embedded Resources.")
             End If
-            ba = New [Byte](CInt((stm.Length - 1)) + 1 - 1) {}
+            ba = New Byte(CInt(stm.Length - 1)) {}
             stm.Read(ba, 0, CInt(stm.Length))
             ' Loading from memory is tried first. On success the method returns without touching
             ' disk, and any failure falls through to the temp-file copy.
@@ -38,11 +37,11 @@ Public Class EmbeddedAssembly
         ' An existing temp file is reused only when its SHA1 hex string, with dashes removed,
         ' matches the embedded bytes. Otherwise it is overwritten.
         Using sha1 As SHA1CryptoServiceProvider = New SHA1CryptoServiceProvider()
-            Dim hash1 As String = BitConverter.ToString(sha1.ComputeHash(ba)).Replace("-", [String].Empty)
+            Dim hash1 As String = BitConverter.ToString(sha1.ComputeHash(ba)).Replace("-", String.Empty)
             filePath = Path.GetTempPath() + fileName
             If (File.Exists(filePath)) Then
                 Dim ba2 As Byte() = File.ReadAllBytes(filePath)
-                Dim hash2 As String = BitConverter.ToString(sha1.ComputeHash(ba2)).Replace("-", [String].Empty)
+                Dim hash2 As String = BitConverter.ToString(sha1.ComputeHash(ba2)).Replace("-", String.Empty)
                 If (hash1 = hash2) Then
                     isFileOK = True
                 Else

@@ -78,8 +78,8 @@ Public Class Pbp
     End Sub
 
 
-    Public Sub SeekPbp(seeOffset As Long, seekPosition As SeekOrigin)
-        PbpStream.Seek(seeOffset, seekPosition)
+    Public Sub SeekPbp(seekOffset As Long, origin As SeekOrigin)
+        PbpStream.Seek(seekOffset, origin)
     End Sub
 
 

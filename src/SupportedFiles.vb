@@ -36,7 +36,7 @@ Module SupportedFiles
     ''' <summary>
     ''' Holds the type found by the last IsSupportedFile call and is shared by all callers.
     ''' </summary>
-    Public fileType As FileTypes = New FileTypes()
+    Public fileType As FileTypes
 
     ''' <summary>
     ''' Throws FileNotFoundException for a missing path. The extension only picks which signatures
@@ -46,9 +46,8 @@ Module SupportedFiles
         If Not File.Exists(input) Then
             Throw New FileNotFoundException()
         End If
-        Dim ext As String = ""
+        Dim ext As String = IO.Path.GetExtension(input).ToLower()
         Dim result As Boolean = False
-        ext = IO.Path.GetExtension(input).ToLower()
         Select Case ext
             Case ".pkg"
                 result = ReadHeader(input, Headers.PKG)
@@ -108,11 +107,11 @@ Module SupportedFiles
     ''' seekpos defaults to 0. Equal Base64 text means equal bytes. A file shorter than the
     ''' signature, or a seekpos past the end, reads fewer bytes and gives False instead of throwing.
     ''' </summary>
-    Private Function ReadHeader(input As String, hbytes As Byte(), Optional seekpos As Long = Nothing) As Boolean
+    Private Function ReadHeader(input As String, hbytes As Byte(), Optional seekpos As Long = 0) As Boolean
         Using br = New BinaryReader(New StreamReader(input).BaseStream)
             br.BaseStream.Seek(seekpos, SeekOrigin.Begin)
-            Dim iso_base64 As String = Convert.ToBase64String(br.ReadBytes(hbytes.Length))
-            If iso_base64 = Convert.ToBase64String(hbytes) Then
+            Dim header_base64 As String = Convert.ToBase64String(br.ReadBytes(hbytes.Length))
+            If header_base64 = Convert.ToBase64String(hbytes) Then
                 Return True
             End If
         End Using
